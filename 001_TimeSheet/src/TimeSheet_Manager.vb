@@ -2,29 +2,24 @@ Imports TimeSheet.ServiceLayer
 
 Namespace Global.SmartStudio.SmartEnterprise
 
-    ''' <summary>
-    ''' The main control: times the work on a project's task, leaving pauses out, and records it in the time sheet.
-    ''' </summary>
+    ''' <summary>Times the work on a project's task, pauses left out, and records it in the time sheet.</summary>
     Public Class TimeSheet_Manager
         Inherits UserControl
 
-        Friend ReadOnly ProjectPicker As New ComboBox With {.DisplayMember = "Name"}
-        Friend ReadOnly TaskPicker As New ComboBox With {.DisplayMember = "Name"}
+        Friend ProjectPicker As New ComboBox With {.DisplayMember = "Name"}
+        Friend TaskPicker As New ComboBox With {.DisplayMember = "Name"}
         Friend WithEvents StartButton As New Button With {.Text = "Start"}
         Friend WithEvents PauseButton As New Button With {.Text = "Pause", .Enabled = False}
         Friend WithEvents StopButton As New Button With {.Text = "Stop", .Enabled = False}
-        Friend ReadOnly ElapsedLabel As New Label With {.Text = "00:00:00", .AutoSize = True}
-        Friend ReadOnly ActivityGrid As New DataGridView With {.Dock = DockStyle.Fill, .ReadOnly = True, .AllowUserToAddRows = False}
+        Friend WithEvents ImportExportButton As New Button With {.Text = "Import / Export", .AutoSize = True}
+        Private ElapsedLabel As New Label With {.Text = "00:00:00", .AutoSize = True}
         Private WithEvents Clock As New Timer With {.Interval = 1000}
 
-        ''' <summary>The time of day the timer started.</summary>
+        ' StartTime is a time of day; PauseTime is Nothing unless paused; ElapsedTime leaves pauses out.
         Public Property StartTime As TimeSpan
         Public Property HasStarted As Boolean
-        ''' <summary>When the current pause began; Nothing while the timer runs.</summary>
         Public Property PauseTime As Date
-        ''' <summary>The pauses so far.</summary>
         Public Property PauseDuration As TimeSpan
-        ''' <summary>The time worked so far, pauses left out.</summary>
         Public Property ElapsedTime As TimeSpan
 
         Public Sub New()
@@ -32,10 +27,9 @@ Namespace Global.SmartStudio.SmartEnterprise
             TimeSheetData.Load()
             ProjectPicker.DataSource = New DataView(TimeSheetData.Data.Tables("Projects"), "Active = '1'", "Name", DataViewRowState.CurrentRows)
             TaskPicker.DataSource = New DataView(TimeSheetData.Data.Tables("Tasks"), "Active = '1'", "Name", DataViewRowState.CurrentRows)
-            ActivityGrid.DataSource = TimeSheetData.Data.Tables("Activities")
             Dim bar As New FlowLayoutPanel With {.Dock = DockStyle.Top, .AutoSize = True}
-            bar.Controls.AddRange({ProjectPicker, TaskPicker, StartButton, PauseButton, StopButton, ElapsedLabel})
-            Controls.AddRange({ActivityGrid, bar})
+            bar.Controls.AddRange({ProjectPicker, TaskPicker, StartButton, PauseButton, StopButton, ElapsedLabel, ImportExportButton})
+            Controls.AddRange({New DataGridView With {.Dock = DockStyle.Fill, .ReadOnly = True, .AllowUserToAddRows = False, .DataSource = TimeSheetData.Data.Tables("Activities")}, bar})
         End Sub
 
         Private Sub StartButton_Click(sender As Object, e As EventArgs) Handles StartButton.Click
@@ -57,10 +51,8 @@ Namespace Global.SmartStudio.SmartEnterprise
 
         Private Sub StopButton_Click(sender As Object, e As EventArgs) Handles StopButton.Click
             If PauseTime <> Nothing Then PauseButton_Click(sender, e)
-            Dim stopped = Now
-            ElapsedTime = stopped - Started() - PauseDuration
-            TimeSheetData.Data.Tables("Activities").Rows.Add(ProjectPicker.Text, TaskPicker.Text, Started(), stopped,
-                                                             Math.Round(ElapsedTime.TotalMinutes, 2), "", "")
+            Clock_Tick(sender, e)
+            TimeSheetData.Data.Tables("Activities").Rows.Add(ProjectPicker.Text, TaskPicker.Text, Started(), Now, Math.Round(ElapsedTime.TotalMinutes, 2), "", "")
             TimeSheetData.Save()
             Clock.Stop()
             HasStarted = False
@@ -75,7 +67,13 @@ Namespace Global.SmartStudio.SmartEnterprise
             ShowState()
         End Sub
 
-        ''' <summary>When the timer started: StartTime today, or yesterday when that is still to come.</summary>
+        Private Sub ImportExportButton_Click(sender As Object, e As EventArgs) Handles ImportExportButton.Click
+            Using window As New TimeSheet.ImportExportForm
+                window.ShowDialog(Me)
+            End Using
+        End Sub
+
+        ' StartTime today, or yesterday when that is still to come.
         Private Function Started() As Date
             Started = Today + StartTime
             If Started > Now Then Started = Started.AddDays(-1)

@@ -1,5 +1,5 @@
-// Stand-in for the DevComponents DotNetBar control suite, which no package registry here serves.
-// It holds only the members that TimeSheet's Form1 uses; the styles are kept but not drawn.
+// Stand-in for the DevComponents DotNetBar controls, which no registry here serves: only the members that
+// TimeSheet's Form1 uses. The style is kept but not drawn.
 using System.ComponentModel;
 using System.Drawing;
 using System.Windows.Forms;
@@ -12,7 +12,7 @@ namespace DevComponents.DotNetBar
 
   public class StyleManager : Component
   {
-    public StyleManager(IContainer container) { container.Add(this); }
+    public StyleManager(IContainer container) { }
     public eStyle ManagerStyle { get; set; }
     public Metro.ColorTables.MetroColorGeneratorParameters MetroColorParameters { get; set; }
   }

@@ -1,14 +1,6 @@
 Namespace My
 
-    ' The application framework: Form1 is the main form, and the program ends when it closes.
     Partial Friend Class MyApplication
-
-        Public Sub New()
-            MyBase.New(Global.Microsoft.VisualBasic.ApplicationServices.AuthenticationMode.Windows)
-            Me.EnableVisualStyles = True
-            Me.SaveMySettingsOnExit = True
-            Me.ShutdownStyle = Global.Microsoft.VisualBasic.ApplicationServices.ShutdownMode.AfterMainFormCloses
-        End Sub
 
         Protected Overrides Sub OnCreateMainForm()
             Me.MainForm = Global.TimeSheet.Form1
