@@ -5,7 +5,6 @@ using TimeSheet.Interfaces;
 using TimeSheet.ServiceLayer;
 using TimeSheet.Utils;
 using System.Xml;
-using System.IO;
 
 namespace TimeSheet.Adapter.XmlFile
 {
@@ -113,11 +112,8 @@ namespace TimeSheet.Adapter.XmlFile
 
     public void Export(DataSet dataSet)
     {
-      StringWriter stringWriter = new StringWriter();
-      XmlTextWriter xmlWriter = new XmlTextWriter(stringWriter);
       // The schema is written with the data so column types survive a later import.
       dataSet.WriteXml(this.settingsUI.XmlFileName, XmlWriteMode.WriteSchema);
-      xmlWriter.Close();
     }
 
     public IPluginHost HostForm { get; set; }
